@@ -10,6 +10,7 @@ Imports Xunit
 ''' record its text and answer OK, since no one can answer a message box here.
 ''' </summary>
 Public Class KopieeinesTeilesTests
+    Implements IDisposable
     Private Const Author As String = "Programmiert von Max Mustermann! Kontakt: max.mustermann@firma.example"
     Private Shared ReadOnly Shown As New List(Of String)
     Private ReadOnly folder As String = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString())).FullName
@@ -25,10 +26,14 @@ Public Class KopieeinesTeilesTests
         Return False
     End Function
 
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Directory.Delete(folder, True)
+    End Sub
+
     ''' <summary>Writes a document of the given extension into the test's folder.</summary>
     Private Function Source(extension As String) As String
         Dim file = Path.Combine(folder, "quelle" & extension)
-        IO.File.WriteAllBytes(file, {1, 2, 0, 255, CByte(extension.Length)})
+        IO.File.WriteAllBytes(file, {1, 2, 0, 255})
         Return file
     End Function
 
