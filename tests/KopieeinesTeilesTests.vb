@@ -92,6 +92,7 @@ Public Class KopieeinesTeilesTests
     <InlineData("Es ist kein Dokument in Solid Edge geöffnet")>
     <InlineData("Das Dokument wurde nicht gespeichert!", ".par")>
     Public Sub ClosedNoDocumentAndCancelledSaveAreReported(message As String, ParamArray arguments As String())
+        ' ".par" stands for a part document of the test's own, with no answer to Save As.
         If arguments.Contains(".par") Then arguments = {Source(".par")}
         Run(AddressOf ClickButton, arguments)
         Assert.Equal(message, Shown.First())
