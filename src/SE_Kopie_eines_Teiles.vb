@@ -44,15 +44,17 @@ Public Class SE_Kopie_eines_Teiles
                     assemblyDocument = CType(application.ActiveDocument, AssemblyDocument)
                     MsgBox("Programmiert von Max Mustermann! Kontakt: max.mustermann@firma.example")
                     Me.Close()
+                    Exit Sub
                 Case SolidEdgeFramework.DocumentTypeConstants.igDraftDocument
                     MsgBox("Es ist eine Draft geöffnet, Drafts werden in dieser Version nicht unterstüzt!")
                     draftDoc = CType(application.ActiveDocument, SolidEdgeDraft.DraftDocument)
                     MsgBox("Programmiert von Max Mustermann! Kontakt: max.mustermann@firma.example")
                     Me.Close()
+                    Exit Sub
 
                 Case SolidEdgeFramework.DocumentTypeConstants.igPartDocument
                     ' Alerts are switched off so that adding and saving run without prompts; they
-                    ' are switched back on once the save is done.
+                    ' are switched back on once the save is done, or in Finally when it fails.
                     application.DisplayAlerts = False
                     Par = CType(application.ActiveDocument, SolidEdgePart.PartDocument)
                     dokumentname = Par.Name
@@ -91,6 +93,7 @@ Public Class SE_Kopie_eines_Teiles
                     MsgBox("Ein unbekanntes Dokument ist geöffnet, diese wird nicht unterstützt!")
                     MsgBox("Programmiert von Max Mustermann! Kontakt: max.mustermann@firma.example")
                     Me.Close()
+                    Exit Sub
                 Case Else
 
 
@@ -102,24 +105,29 @@ Public Class SE_Kopie_eines_Teiles
                 MsgBox("Solid Edge ist geschlossen")
                 MsgBox("Programmiert von Max Mustermann! Kontakt: max.mustermann@firma.example")
                 Me.Close()
+                Exit Sub
             Else
                 If ex.HResult = "-2147467259" Then
                     MsgBox("Es ist kein Dokument in Solid Edge geöffnet")
                     MsgBox("Programmiert von Max Mustermann! Kontakt: max.mustermann@firma.example")
                     Me.Close()
+                    Exit Sub
                 Else
                     If ex.HResult = "-2147467260" Then
                         MsgBox("Das Dokument wurde nicht gespeichert!")
                         MsgBox("Programmiert von Max Mustermann! Kontakt: max.mustermann@firma.example")
                         Me.Close()
+                        Exit Sub
                     Else
                         MsgBox(ex.Message)
                     End If
                 End If
             End If
         Finally
-            ' This runs in Finally so the COM reference is released on every path.
+            ' This runs in Finally so that alerts are back on and the COM reference is released
+            ' on every path.
             If (Not application Is Nothing) Then
+                application.DisplayAlerts = True
                 Marshal.ReleaseComObject(application)
                 application = Nothing
             End If

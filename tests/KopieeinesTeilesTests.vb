@@ -97,5 +97,7 @@ Public Class KopieeinesTeilesTests
         Run(AddressOf ClickButton, arguments)
         Assert.Equal(message, Shown.First())
         Assert.Equal(Author, Shown.Last())
+        ' Alerts that the copy switched off are back on after it failed.
+        Assert.True(If(SolidEdgeFramework.Application.Running?.DisplayAlerts, True))
     End Sub
 End Class
